@@ -1396,8 +1396,8 @@ Public Class PurchaseMonitorForm
                     strData = strData & fncMaker_Nm_Get(drData("MAKER")) & ","
                     strData = strData & Format(CInt(drData("TANTO")), "#0") & ","
                     ' The tax label comes from the supplier master for each header row. When the
-                    ' lookup fails, no field is written, and the later fields on that line sit one
-                    ' column to the left.
+                    ' lookup fails, the field is written empty, as the report leaves it blank, so the
+                    ' later fields on that line keep their columns.
                     With gobjSIIRE
                         .sub_Clear_All()
                         .mudtSIIRE(0).mintKAISYA = gintIni会社
@@ -1408,6 +1408,8 @@ Public Class PurchaseMonitorForm
                             Else
                                 strData = strData & "外税仕入,"
                             End If
+                        Else
+                            strData = strData & ","
                         End If
                     End With
                     strData = strData & Format(CInt(drData("SEQ")), "#0") & ","
