@@ -313,6 +313,8 @@ Public Class PurchaseMonitorForm
         '   フォーム部品定義
         '==============================================
         Dim ii As Integer
+        ' Under Mono, Shown is raised even after Load closed the form (a broken definition file).
+        If IsDisposed Then Exit Sub
         With gFrmプリント範囲
             AddHandler .Frmプリント範囲_ShownGo, AddressOf gFrmプリント範囲_ShownGo
             AddHandler .Frmプリント範囲_Disp_New_Go, AddressOf gFrmプリント範囲_Disp_New_Go
@@ -478,7 +480,9 @@ Public Class PurchaseMonitorForm
             .ShowDialog()
         End With
         ' Closing after ShowDialog returns ends the application, because this form is the one
-        ' passed to Application.Run.
+        ' passed to Application.Run. Under Mono a disabled form ignores Close, so it is enabled
+        ' first.
+        Enabled = True
         Close()
 
 
@@ -532,6 +536,8 @@ Public Class PurchaseMonitorForm
                     End If
                 End With
                 sr.Close()
+                ' Under Mono a disabled form ignores Close, so it is enabled first.
+                Enabled = True
                 Me.Close()
             End Try
         Else
