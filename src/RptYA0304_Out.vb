@@ -992,10 +992,10 @@ Public Class RptYA0304_Out
                             End If
                             dtbTitle.Rows.Add(dtbTilet_Rowwk)
                         End If
-                        ' For the store item, a flag of 10 adds a separate row with the fixed text
-                        ' 自由選択 and no To part. This can appear together with the row above when a
-                        ' fixed store is set.
-                        If .gudt項目Data(i).mintFlag = 10 Or .gudt項目Data(i).mintFlag = 10 Then
+                        ' For the store item, a flag of 10 or 11 adds a separate row with the fixed
+                        ' text 自由選択 and no To part. This can appear together with the row above when
+                        ' a fixed store is set.
+                        If .gudt項目Data(i).mintFlag = 10 Or .gudt項目Data(i).mintFlag = 11 Then
                             intJ = intJ + 1
                             dtbTilet_Rowwk = dtbTitle.NewRow
                             dtbTilet_Rowwk("POSY") = .gudt項目Data(i).mintPosY
