@@ -118,12 +118,16 @@ Public Class ProgramDriver
 
     ''' <summary>Runs a function on the program's thread and returns its value.</summary>
     Public Function Ui(Of T)(ByVal fnc As Func(Of T)) As T
-        Return DirectCast(OpenForm(Function(f) True).Invoke(fnc), T)
+        Return DirectCast(OpenForm(AddressOf IsLive).Invoke(fnc), T)
     End Function
 
     Public Sub Ui(ByVal act As Action)
-        OpenForm(Function(f) True).Invoke(act)
+        OpenForm(AddressOf IsLive).Invoke(act)
     End Sub
+
+    Private Shared Function IsLive(ByVal frm As Form) As Boolean
+        Return frm.IsHandleCreated AndAlso Not frm.IsDisposed
+    End Function
 
     ''' <summary>Presses a key on a form (the dialog when none is given) as the keyboard does, without waiting for what it opens.</summary>
     Public Sub Key(ByVal keyData As Keys, Optional ByVal ctl As Control = Nothing)
@@ -159,8 +163,10 @@ Public Class ProgramDriver
 
     ''' <summary>Waits for a message box and closes it; returns the message the program last read.</summary>
     Public Function CloseMessageBox() As String
+        OpenForm(Function(f) f.GetType().Name = "MessageBoxForm" AndAlso f.Visible)
+        Dim strMsg As String = gobjCommDB.mstrMsg_1
         Answer("MessageBoxForm", True)
-        Return gobjCommDB.mstrMsg_1
+        Return strMsg
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
