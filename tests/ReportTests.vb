@@ -27,11 +27,11 @@ Public Class ReportTests
         Return frm.mrptOut
     End Function
 
-    ''' <summary>The text each named control printed on a page (the last one of that name).</summary>
+    ''' <summary>The text each named control printed on a page (the first one of that name).</summary>
     Private Shared Function Printed(ByVal pag As ARPage) As Dictionary(Of String, String)
         Dim dic As New Dictionary(Of String, String)
         For Each itm As ARPageItem In pag.Items
-            If itm.Text IsNot Nothing Then dic(itm.Name) = itm.Text
+            If itm.Text IsNot Nothing AndAlso Not dic.ContainsKey(itm.Name) Then dic(itm.Name) = itm.Text
         Next
         Return dic
     End Function
@@ -39,7 +39,10 @@ Public Class ReportTests
     <Fact>
     Public Sub F5_ShowsStoreSlipLinesTotalsAndConditions()
         mrun.Start()
-        mrun.Ui(Sub() mrun.Dialog.txt店舗To.Text = "2")
+        mrun.Ui(Sub()
+                    mrun.Dialog.txt店舗From.Text = "1"
+                    mrun.Dialog.txt店舗To.Text = "2"
+                End Sub)
 
         Dim rpt As ActiveReport = ShowReport()
 
