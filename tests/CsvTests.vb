@@ -26,12 +26,23 @@ Public Class CsvTests
         ProgramDriver.Sql(strSQL)
     End Sub
 
+    ''' <summary>Sets field intField of a definition line in the written definition file.</summary>
+    Public Shared Sub SetDefinition(ByVal strLine As String, ByVal intField As Integer, ByVal strValue As String)
+        Dim xml As XElement = XElement.Load(ProgramDriver.DefinitionFile)
+        Dim strFields() As String = xml.Element(strLine).Value.Split(","c)
+        strFields(intField) = strValue
+        xml.Element(strLine).Value = String.Join(",", strFields)
+        Using sw As New StreamWriter(ProgramDriver.DefinitionFile, False, Text.Encoding.GetEncoding("Shift_JIS"))
+            xml.Save(sw)
+        End Using
+    End Sub
+
     ''' <summary>Presses F8, accepts the file dialog and returns the lines of the CSV file written.</summary>
-    Private Function WriteCsv() As String()
-        mrun.Key(Keys.F8)
-        mrun.Answer("DialogForm", True)
-        Dim strFile As String = Path.Combine(mrun.WorkDir, "仕入モニター_YA0304.csv")
-        mrun.WaitFor(Function() mrun.Dialog.CntFP.mcntFPstrMsg = "M27 CSV終了", "the CSV to be written")
+    Public Shared Function WriteCsv(ByVal run As ProgramDriver) As String()
+        run.Key(Keys.F8)
+        run.Answer("DialogForm", True)
+        Dim strFile As String = Path.Combine(run.WorkDir, "仕入モニター_YA0304.csv")
+        run.WaitFor(Function() run.Dialog.CntFP.mcntFPstrMsg = "M27 CSV終了", "the CSV to be written")
         Return File.ReadAllLines(strFile, Text.Encoding.GetEncoding("Shift_JIS"))
     End Function
 
@@ -47,7 +58,7 @@ Public Class CsvTests
                     mrun.Dialog.txtメーカーTo.Text = "150"
                 End Sub)
 
-        Dim strLines() As String = WriteCsv()
+        Dim strLines() As String = WriteCsv(mrun)
 
         Assert.Equal("仕入モニター(YA0304)", strLines(0))
         Assert.StartsWith("店舗 :,店舗名称,処理日付,", strLines(1))
@@ -61,5 +72,38 @@ Public Class CsvTests
         ' kind 5 gets no header row; its line is still written
         Assert.Equal("C-3", strLines(6).Split(","c)(18))
         Assert.DoesNotContain(strLines, Function(s) s.Contains("B-2"))
+    End Sub
+
+    <Fact>
+    Public Sub F8_StoreRangeAndSupplierFreeSelection_LimitTheSlips()
+        AddSlip(1, 1, 1, 1001, 100, "A-1", 1, 1, 2)
+        AddSlip(1, 1, 2, 1002, 100, "B-2", 1, 1, 2)
+        AddSlip(2, 1, 3, 1002, 100, "C-3", 1, 1, 2)
+        mrun.Start()
+        mrun.Key(Keys.F1)
+        mrun.WaitEnd()
+        SetDefinition("Xml仕入先", 2, "0010")
+
+        mrun.Start()
+        mrun.Ui(Sub() mrun.Dialog.txt店舗To.Text = "1")
+        Dim btn As Button = mrun.Ui(Function() mrun.Dialog.Controls.OfType(Of Button)().Single(Function(b) b.Text = "自由選択"))
+        btn.BeginInvoke(New Action(AddressOf btn.PerformClick))
+        DialogTests.Pick(mrun, "仕入先選択", 1002)
+        Dim strLines() As String = WriteCsv(mrun)
+
+        Assert.Equal({"B-2"}, strLines.Where(Function(s) s.StartsWith(",")).Select(Function(s) s.Split(","c)(18)))
+    End Sub
+
+    <Fact>
+    Public Sub F8_NoDataShowsMessage15_CancelShowsMessage21()
+        mrun.Start()
+        mrun.Key(Keys.F8)
+        Assert.Equal("M15 該当データなし", mrun.CloseMessageBox())
+
+        AddSlip(1, 1, 1, 1001, 100, "A-1", 1, 1, 2)
+        mrun.Key(Keys.F8)
+        mrun.Answer("DialogForm", False)
+        mrun.WaitFor(Function() mrun.Dialog.CntFP.mcntFPstrMsg = "M21 CSV中止", "message 21")
+        Assert.Empty(Directory.GetFiles(mrun.WorkDir))
     End Sub
 End Class

@@ -118,12 +118,19 @@ Public Class ProgramDriver
 
     ''' <summary>Runs a function on the program's thread and returns its value.</summary>
     Public Function Ui(Of T)(ByVal fnc As Func(Of T)) As T
-        Return DirectCast(OpenForm(AddressOf IsLive).Invoke(fnc), T)
+        Return DirectCast(UiInvoke(fnc), T)
     End Function
 
     Public Sub Ui(ByVal act As Action)
-        OpenForm(AddressOf IsLive).Invoke(act)
+        UiInvoke(act)
     End Sub
+
+    Private Function UiInvoke(ByVal dlg As [Delegate]) As Object
+        Dim frm As Form = OpenForm(AddressOf IsLive)
+        Dim ar As IAsyncResult = frm.BeginInvoke(dlg)
+        If Not ar.AsyncWaitHandle.WaitOne(30000) Then Throw New TimeoutException("the program's thread is busy")
+        Return frm.EndInvoke(ar)
+    End Function
 
     Private Shared Function IsLive(ByVal frm As Form) As Boolean
         Return frm.IsHandleCreated AndAlso Not frm.IsDisposed
@@ -153,12 +160,19 @@ Public Class ProgramDriver
     ''' <summary>Waits for a modal form of the given type name and presses its accept or cancel button.</summary>
     Public Function Answer(ByVal strTypeName As String, ByVal blnAccept As Boolean) As Form
         Dim frm As Form = OpenForm(Function(f) f.GetType().Name = strTypeName AndAlso f.Visible)
-        frm.BeginInvoke(New Action(Sub()
-                                       Dim btn As IButtonControl = If(blnAccept, frm.AcceptButton, frm.CancelButton)
-                                       If btn Is Nothing Then frm.Close() Else btn.PerformClick()
-                                   End Sub))
-        WaitFor(Function() Not frm.Visible, strTypeName & " to close")
-        Return frm
+        ' A form still setting itself up may miss the first press, so it is pressed again.
+        For intTry As Integer = 1 To 10
+            frm.BeginInvoke(New Action(Sub()
+                                           Dim btn As IButtonControl = If(blnAccept, frm.AcceptButton, frm.CancelButton)
+                                           If btn Is Nothing Then frm.Close() Else btn.PerformClick()
+                                       End Sub))
+            Try
+                WaitFor(Function() Not frm.Visible, strTypeName & " to close", 3)
+                Return frm
+            Catch ex As TimeoutException
+            End Try
+        Next
+        Throw New TimeoutException(strTypeName & " did not close")
     End Function
 
     ''' <summary>Waits for a message box and closes it; returns the message the program last read.</summary>
@@ -170,18 +184,17 @@ Public Class ProgramDriver
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        If mthread IsNot Nothing AndAlso mthread.IsAlive Then
-            Try
-                For Each frm As Form In Ui(Function() Application.OpenForms.Cast(Of Form)().Reverse().ToArray())
-                    frm.BeginInvoke(New Action(AddressOf frm.Close))
-                Next
-                WaitFor(Function() Not mthread.IsAlive, "the program to end", 10)
-            Catch ex As Exception
-            End Try
-        End If
         Try
             Directory.Delete(WorkDir, True)
         Catch ex As IOException
         End Try
+        ' The program is closed form by form, the last opened first, so the next test starts alone.
+        For intTry As Integer = 1 To 10
+            If mthread Is Nothing OrElse Not mthread.IsAlive Then Exit Sub
+            Dim frm As Form = Ui(Function() Application.OpenForms.Cast(Of Form)().Last(Function(f) IsLive(f) AndAlso f.Visible))
+            frm.BeginInvoke(New Action(AddressOf frm.Close))
+            WaitFor(Function() Not mthread.IsAlive OrElse Not IsLive(frm) OrElse Not frm.Visible, "a form to close", 10)
+        Next
+        Throw New TimeoutException("the program did not end")
     End Sub
 End Class
