@@ -1,17 +1,8 @@
 ''' <summary>F8 ＣＳＶ: the fetch, the merge of the size rows, the filters and the CSV file.</summary>
 Public Class CsvTests
-    Implements IDisposable
+    Inherits ProgramTests
 
-    Private ReadOnly mrun As New ProgramDriver
     Private Shared ReadOnly Today As String = Format(Now, "yyyyMMdd")
-
-    Public Sub New()
-        ProgramDriver.ResetDatabase()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        mrun.Dispose()
-    End Sub
 
     ''' <summary>A slip of today: its header row and one line of size rows (mpos, size, quantity).</summary>
     Public Shared Sub AddSlip(ByVal intTenpo As Integer, ByVal intKubn As Integer, ByVal intSeq As Integer, ByVal intSiire As Integer,

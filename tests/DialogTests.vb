@@ -1,16 +1,6 @@
 ''' <summary>The print-range dialog as the host drives it: staff change and F1, checks, F3, the store picker.</summary>
 Public Class DialogTests
-    Implements IDisposable
-
-    Private ReadOnly mrun As New ProgramDriver
-
-    Public Sub New()
-        ProgramDriver.ResetDatabase()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        mrun.Dispose()
-    End Sub
+    Inherits ProgramTests
 
     ''' <summary>Ticks the rows of an open picker whose codes are given and presses OK.</summary>
     Public Shared Sub Pick(ByVal run As ProgramDriver, ByVal strTitle As String, ByVal ParamArray intCds() As Integer)

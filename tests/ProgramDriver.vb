@@ -198,3 +198,18 @@ Public Class ProgramDriver
         Throw New TimeoutException("the program did not end")
     End Sub
 End Class
+
+''' <summary>A test class whose tests each run the program on the tests' database, emptied of slips.</summary>
+Public MustInherit Class ProgramTests
+    Implements IDisposable
+
+    Protected ReadOnly mrun As New ProgramDriver
+
+    Protected Sub New()
+        ProgramDriver.ResetDatabase()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        mrun.Dispose()
+    End Sub
+End Class

@@ -3,18 +3,11 @@ Imports PdfSharp.Pdf.IO
 
 ''' <summary>F5 表示, F6 即印字, F7 ＰＤＦ: the report run by the engine stand-in and its outputs.</summary>
 Public Class ReportTests
-    Implements IDisposable
-
-    Private ReadOnly mrun As New ProgramDriver
+    Inherits ProgramTests
 
     Public Sub New()
-        ProgramDriver.ResetDatabase()
         CsvTests.AddSlip(1, 1, 1, 1001, 100, "A-1", 1, 1, 2, 3, 3, 3)
         CsvTests.AddSlip(2, 1, 2, 1002, 200, "B-2", 2, 2, 4)
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        mrun.Dispose()
     End Sub
 
     ''' <summary>Presses F5 and returns the report shown in the viewer; the viewer is closed with Esc.</summary>

@@ -1,16 +1,6 @@
 ''' <summary>Shift+F5 設定: the printer of F6, kept in the screen definition file.</summary>
 Public Class SettingsTests
-    Implements IDisposable
-
-    Private ReadOnly mrun As New ProgramDriver
-
-    Public Sub New()
-        ProgramDriver.ResetDatabase()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        mrun.Dispose()
-    End Sub
+    Inherits ProgramTests
 
     Private Sub ChoosePrinter(ByVal strPrinter As String, ByVal blnOK As Boolean)
         mrun.Key(Keys.Shift Or Keys.F5)

@@ -1,16 +1,6 @@
 ''' <summary>The start job: settings, database, screen definition file and the print-range dialog.</summary>
 Public Class StartTests
-    Implements IDisposable
-
-    Private ReadOnly mrun As New ProgramDriver
-
-    Public Sub New()
-        ProgramDriver.ResetDatabase()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        mrun.Dispose()
-    End Sub
+    Inherits ProgramTests
 
     <Fact>
     Public Sub Start_ShowsDialogWithHeaderFromSettings_AndWritesDefinition()
