@@ -19,7 +19,7 @@ Public Class FrmYA0304_設定
         FormBorderStyle = FormBorderStyle.FixedDialog
         MaximizeBox = False
         MinimizeBox = False
-        StartPosition = FormStartPosition.CenterParent
+        StartPosition = FormStartPosition.CenterScreen
         ClientSize = New Size(360, 100)
 
         cmbプリンター.Items.Add("")
