@@ -212,9 +212,7 @@ Namespace clsCommDB
 
         ''' <summary>Adds the company's 帳合 suppliers (cyouai set) to a table of CD and NM.</summary>
         Public Sub fncSQL_DataTable_DataGridIndex_Get帳合(ByVal dtb As DataTable)
-            For Each row As DataRow In fncSQL_Select(mcnnMate, "SELECT cd, nm FROM siire WHERE kaisya = @p0 AND cyouai <> 0 ORDER BY cd", mintKAISYA).Rows
-                dtb.Rows.Add(row("cd"), row("nm"))
-            Next
+            subCD_NM_Load(mcnnMate, "siire", mintKAISYA, dtb, " AND cyouai <> 0")
         End Sub
     End Class
 
@@ -226,9 +224,9 @@ Namespace clsCommDB
     End Class
 
     Friend Module modMasters
-        ''' <summary>Adds CD and NM of a company's master table to a table of CD and NM.</summary>
-        Friend Sub subCD_NM_Load(ByVal cnn As NpgsqlConnection, ByVal strTable As String, ByVal intKaisya As Integer, ByVal dtb As DataTable)
-            For Each row As DataRow In fncSQL_Select(cnn, "SELECT cd, nm FROM " & strTable & " WHERE kaisya = @p0 ORDER BY cd", intKaisya).Rows
+        ''' <summary>Adds CD and NM of a company's master table (rows of strWhere too) to a table of CD and NM.</summary>
+        Friend Sub subCD_NM_Load(ByVal cnn As NpgsqlConnection, ByVal strTable As String, ByVal intKaisya As Integer, ByVal dtb As DataTable, Optional ByVal strWhere As String = "")
+            For Each row As DataRow In fncSQL_Select(cnn, "SELECT cd, nm FROM " & strTable & " WHERE kaisya = @p0" & strWhere & " ORDER BY cd", intKaisya).Rows
                 dtb.Rows.Add(row("cd"), row("nm"))
             Next
         End Sub
