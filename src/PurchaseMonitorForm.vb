@@ -2018,7 +2018,8 @@ Public Class PurchaseMonitorForm
         Dim frmSetting As FrmYA0304_設定
         Dim intPDF_OUT_Status As Integer
 
-        ' A new report form is created on each call. Keys that do not show it leave it unused.
+        ' A new report form is created on each call and disposed at its end. Keys that do not show it
+        ' leave it unused.
         frmRpt = New mFrmRptPrint()
 
         With gFrmプリント範囲
@@ -2034,6 +2035,7 @@ Public Class PurchaseMonitorForm
                 Case Is = 17
                     frmSetting = New FrmYA0304_設定
                     frmSetting.ShowDialog()
+                    frmSetting.Dispose()
                     frmSetting = Nothing
                     .CntFP.cntsubFP_Disp(1)
 
@@ -2051,6 +2053,7 @@ Public Class PurchaseMonitorForm
                             ' read how to output: 1 for display, 2 for print, 3 for PDF.
                             gintPrintType = 1
                             frmRpt.ShowDialog()
+                            frmRpt.Dispose()
                             frmRpt = Nothing
                         End If
                     End If
@@ -2073,6 +2076,7 @@ Public Class PurchaseMonitorForm
                             gFrmプリント範囲.CntFP.Refresh()
 
                             frmRpt.ShowDialog()
+                            frmRpt.Dispose()
                             frmRpt = Nothing
 
                             With gobjCommDB
@@ -2100,6 +2104,7 @@ Public Class PurchaseMonitorForm
                             If intPDF_OUT_Status = 0 Then
                                 gintPrintType = 3
                                 frmRpt.ShowDialog()
+                                frmRpt.Dispose()
                                 frmRpt = Nothing
                             End If
                         Else
@@ -2118,6 +2123,7 @@ Public Class PurchaseMonitorForm
                     End If
             End Select
         End With
+        If frmRpt IsNot Nothing Then frmRpt.Dispose()
 
         e = 0
 
