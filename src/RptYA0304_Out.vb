@@ -485,7 +485,7 @@ Public Class RptYA0304_Out
     ''' order with no sorting here. The grouping into stores and slips is therefore only as correct
     ''' as the order of the table.
     ''' </summary>
-    Private Sub RptYA0304_Out2_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles MyBase.FetchData
+    Private Sub RptYA0304_Out_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles MyBase.FetchData
 
         '最肩の場合終わり
         If mintI > mintDitailMax - 1 Then
@@ -774,8 +774,6 @@ Public Class RptYA0304_Out
         Dim orderstr As String
         Dim dtvTilet As DataView
         Dim dtbTilet_New As DataTable
-        Dim dtbTilet_Rowwk As DataRow
-        Dim dtbTilet_RowNew As DataRow
         Dim intmax As Integer
         '１０項目条件設定
         orderstr = " POSY "
@@ -1325,11 +1323,6 @@ Public Class RptYA0304_Out
     Private Sub Sub検索条件設定(ByVal dtbTitle As DataTable, ByVal intmax As Integer)
         Dim i As Integer
         Dim dtbTilet_Rowwk As DataRow
-        Dim intrbnstock As Integer
-        Dim intrbntnstock As Integer
-        Dim intrbn1stock As Integer
-        Dim intrbn2stock As Integer
-        Dim intrbn3stock As Integer
 
         ' Each row goes to a label slot by its position after sorting, not by which condition
         ' produced it. Row 0 fills lbl1, row 1 fills lbl2, and so on, so the case comments below
