@@ -21,9 +21,9 @@ Public Class RptYA0304_Out
     ''' </summary>
     Private mintI As Integer = 0
     ''' <summary>
-    ''' i is the item counter for alternate-line shading in Detail_Format.
+    ''' mintDetailCnt is the item counter for alternate-line shading in Detail_Format.
     ''' </summary>
-    Dim i As Integer = 1
+    Dim mintDetailCnt As Integer = 1
     Private mintGyo As Integer '          現在出力済み行数
     Private mintDataMax As Integer
     ''' <summary>
@@ -31,7 +31,7 @@ Public Class RptYA0304_Out
     ''' already be filled when the report is created. Rows added to it afterwards are neither
     ''' fetched nor counted in the progress bar.
     ''' </summary>
-    Private mintDitailMax As Integer = gdtbMain.Rows.Count
+    Private mintDetailMax As Integer = gdtbMain.Rows.Count
     Private mintMaxPage As Integer '     最大ページ数
     Private mintPage As Integer '        現在ページ
     Private mbln1LinePrint As Boolean
@@ -453,9 +453,9 @@ Public Class RptYA0304_Out
         Me.Fields.Add("TKOSU")
         Me.Fields.Add("TDKEI")
         Me.Fields.Add("TUKEI")
-        ' i is set to 1 again by GrpHDENP_BeforePrint before each slip's items, so this value does
-        ' not decide the shading.
-        i = 0
+        ' mintDetailCnt is set to 1 again by GrpHDENP_BeforePrint before each slip's items, so this
+        ' value does not decide the shading.
+        mintDetailCnt = 0
         mintPage = 0
         mintGyo = 0
         mbln1LinePrint = True
@@ -477,7 +477,7 @@ Public Class RptYA0304_Out
 
         ' The progress bar maximum is the row count taken at construction. FetchData moves the
         ' position one step per row.
-        gcntFP.mcntFPintPbar(0) = mintDitailMax
+        gcntFP.mcntFPintPbar(0) = mintDetailMax
     End Sub
 
     ''' <summary>
@@ -488,8 +488,8 @@ Public Class RptYA0304_Out
     Private Sub RptYA0304_Out_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles MyBase.FetchData
 
         '最肩の場合終わり
-        If mintI > mintDitailMax - 1 Then
-            ' With an empty table, mintDitailMax - 1 is -1, so the very first call ends the report
+        If mintI > mintDetailMax - 1 Then
+            ' With an empty table, mintDetailMax - 1 is -1, so the very first call ends the report
             ' with no records.
             eArgs.EOF = True
             Exit Sub
@@ -733,7 +733,7 @@ Public Class RptYA0304_Out
         mintI = mintI + 1
 
         ' The progress position is the count of rows consumed so far, against the maximum set in
-        ' DataInitialize. It reaches mintDitailMax on the last row.
+        ' DataInitialize. It reaches mintDetailMax on the last row.
         gcntFP.mcntFPintPbar(1) = mintI
         gcntFP.cntsubFP_Disp(6)
         ' EOF must be set back to False on every normal row, or the report stops after this
@@ -749,19 +749,20 @@ Public Class RptYA0304_Out
     Private Sub Detail_Format(ByVal sender As Object, ByVal e As System.EventArgs) Handles Detail.Format
         Me.Detail.AddBookmark("(店舗：" & Me.lblTENPOCD.Text & ")" & Me.lblTENPONM.Text & "\(処理日付：" & Me.lblSDATE.Text & ")\(仕入先：" & Me.lblSIIRE.Text & ")" & Me.lblSIIRENm.Text & "\(伝票番号：" & Me.lblDENP.Text & ")")
         ' Shading alternates per item line, with odd counts in WhiteSmoke and even counts in
-        ' White. Because i restarts at 1 on each slip header, the pattern restarts per slip.
-        If i Mod 2 = 0 Then
+        ' White. Because mintDetailCnt restarts at 1 on each slip header, the pattern restarts per
+        ' slip.
+        If mintDetailCnt Mod 2 = 0 Then
             Me.Detail.BackColor = System.Drawing.Color.White
         Else
             Me.Detail.BackColor = System.Drawing.Color.WhiteSmoke
         End If
-        i = i + 1
+        mintDetailCnt = mintDetailCnt + 1
     End Sub
 
     Private Sub GrpHDENP_BeforePrint(ByVal sender As Object, ByVal e As System.EventArgs) Handles GrpHDENP.BeforePrint
-        ' Resetting i here makes each slip's item shading start the same way, whatever the
-        ' previous slip's line count was.
-        i = 1
+        ' Resetting mintDetailCnt here makes each slip's item shading start the same way, whatever
+        ' the previous slip's line count was.
+        mintDetailCnt = 1
     End Sub
 
     ''' <summary>
@@ -770,44 +771,44 @@ Public Class RptYA0304_Out
     ''' the radio captions and the column headings.
     ''' </summary>
     Private Sub sub検索条件設定処理()
-        Dim dtbTilet As New System.Data.DataTable
+        Dim dtbTitle As New System.Data.DataTable
         Dim orderstr As String
-        Dim dtvTilet As DataView
-        Dim dtbTilet_New As DataTable
+        Dim dtvTitle As DataView
+        Dim dtbTitle_New As DataTable
         Dim intmax As Integer
         '１０項目条件設定
         orderstr = " POSY "
 
-        Call subdtbTilet_New_Set(dtbTilet)
+        Call subdtbTitle_New_Set(dtbTitle)
         ' intmax starts at -1 and is raised once per row added. It ends as the last row index, for
         ' example 3 when four conditions are stored, or -1 when none are.
         intmax = -1
-        Call Sub検索条件格納(dtbTilet, intmax)
+        Call Sub検索条件格納(dtbTitle, intmax)
 
-        dtvTilet = dtbTilet.DefaultView
+        dtvTitle = dtbTitle.DefaultView
         ' Clone copies the columns and their default values but no rows.
-        dtbTilet_New = dtbTilet.Clone
+        dtbTitle_New = dtbTitle.Clone
 
         ' The sort happens only in the DataView, and Sub検索条件設定 reads dtbTitle.Rows(i), which is in
         ' insertion order. Copying the sorted view row by row into a clone is what makes Rows(0)
         ' the condition with the smallest POSY. Without the copy, the labels would follow the
         ' order of the cases in Sub検索条件格納 instead of screen position.
-        dtvTilet.Sort = orderstr
+        dtvTitle.Sort = orderstr
         ' Iterating the view returns its rows in the sort order set just above.
-        For Each dtvTiletRow As DataRowView In dtvTilet
+        For Each dtvTitleRow As DataRowView In dtvTitle
 
-            dtbTilet_New.ImportRow(dtvTiletRow.Row)
+            dtbTitle_New.ImportRow(dtvTitleRow.Row)
 
         Next
 
         ' The original table is emptied and replaced by the sorted copy, and the sorted copy is
         ' the one passed on.
-        dtbTilet.Clear()
-        dtbTilet = dtbTilet_New
+        dtbTitle.Clear()
+        dtbTitle = dtbTitle_New
         ' intmax still matches the row count because the copy holds exactly the rows that were
         ' added.
-        Call Sub検索条件設定(dtbTilet, intmax)
-        dtbTilet = Nothing
+        Call Sub検索条件設定(dtbTitle, intmax)
+        dtbTitle = Nothing
 
         Dim intIndex As Integer
 
@@ -940,21 +941,19 @@ Public Class RptYA0304_Out
     ''' every row. Rows stored without a To part rely on 0 and "" here instead of DBNull, which
     ''' would make those conversions throw.
     ''' </summary>
-    Private Sub subdtbTilet_New_Set(ByRef dtbtitle As DataTable)
-        dtbtitle.Clear()
-        dtbtitle.Columns.Add("NAME", Type.GetType("System.String"))
-        dtbtitle.Columns.Add("POSY", Type.GetType("System.Int32"))
-        dtbtitle.Columns.Add("FROM", Type.GetType("System.String"))
-        ' Rows are written to this column as "TO". DataTable column lookup by name ignores case
-        ' when no other column differs only by case, so both spellings reach this column.
-        dtbtitle.Columns.Add("To", Type.GetType("System.String"))
-        dtbtitle.Columns.Add("TOFLAG", Type.GetType("System.Int32"))
+    Private Sub subdtbTitle_New_Set(ByRef dtbTitle As DataTable)
+        dtbTitle.Clear()
+        dtbTitle.Columns.Add("NAME", Type.GetType("System.String"))
+        dtbTitle.Columns.Add("POSY", Type.GetType("System.Int32"))
+        dtbTitle.Columns.Add("FROM", Type.GetType("System.String"))
+        dtbTitle.Columns.Add("TO", Type.GetType("System.String"))
+        dtbTitle.Columns.Add("TOFLAG", Type.GetType("System.Int32"))
         '条件列にデフォルト値を設定
-        dtbtitle.Columns("NAME").DefaultValue = ""
-        dtbtitle.Columns("POSY").DefaultValue = 0
-        dtbtitle.Columns("FROM").DefaultValue = ""
-        dtbtitle.Columns("To").DefaultValue = ""
-        dtbtitle.Columns("TOFLAG").DefaultValue = 0
+        dtbTitle.Columns("NAME").DefaultValue = ""
+        dtbTitle.Columns("POSY").DefaultValue = 0
+        dtbTitle.Columns("FROM").DefaultValue = ""
+        dtbTitle.Columns("TO").DefaultValue = ""
+        dtbTitle.Columns("TOFLAG").DefaultValue = 0
 
 
     End Sub
@@ -967,7 +966,7 @@ Public Class RptYA0304_Out
     ''' </summary>
     Private Sub Sub検索条件格納(ByRef dtbTitle As DataTable, ByRef intJ As Integer)
         Dim i As Integer
-        Dim dtbTilet_Rowwk As DataRow
+        Dim dtbTitle_Rowwk As DataRow
 
         For i = 1 To 23
             With gFrmプリント範囲
@@ -979,29 +978,29 @@ Public Class RptYA0304_Out
                         '店舗
                         If .gudt項目Data(i).mintFlag = 1 Or gintIni処理店舗 <> 99999 Then
                             intJ = intJ + 1
-                            dtbTilet_Rowwk = dtbTitle.NewRow
-                            dtbTilet_Rowwk("POSY") = .gudt項目Data(i).mintPosY
+                            dtbTitle_Rowwk = dtbTitle.NewRow
+                            dtbTitle_Rowwk("POSY") = .gudt項目Data(i).mintPosY
                             ' Asterisks are removed from the item name before it is printed.
-                            dtbTilet_Rowwk("NAME") = Replace(.gudt項目Data(i).mstrName, "*", "")
-                            dtbTilet_Rowwk("FROM") = gFrmプリント範囲.txt店舗From.Text
+                            dtbTitle_Rowwk("NAME") = Replace(.gudt項目Data(i).mstrName, "*", "")
+                            dtbTitle_Rowwk("FROM") = gFrmプリント範囲.txt店舗From.Text
                             If gintIni処理店舗 = 99999 Then
-                                dtbTilet_Rowwk("TO") = gFrmプリント範囲.txt店舗To.Text
-                                dtbTilet_Rowwk("TOFLAG") = .gudt項目Data(i).mintToTxtFlag
+                                dtbTitle_Rowwk("TO") = gFrmプリント範囲.txt店舗To.Text
+                                dtbTitle_Rowwk("TOFLAG") = .gudt項目Data(i).mintToTxtFlag
                             End If
-                            dtbTitle.Rows.Add(dtbTilet_Rowwk)
+                            dtbTitle.Rows.Add(dtbTitle_Rowwk)
                         End If
                         ' For the store item, a flag of 10 or 11 adds a separate row with the fixed
                         ' text 自由選択 and no To part. This can appear together with the row above when
                         ' a fixed store is set.
                         If .gudt項目Data(i).mintFlag = 10 Or .gudt項目Data(i).mintFlag = 11 Then
                             intJ = intJ + 1
-                            dtbTilet_Rowwk = dtbTitle.NewRow
-                            dtbTilet_Rowwk("POSY") = .gudt項目Data(i).mintPosY
-                            dtbTilet_Rowwk("NAME") = Replace(.gudt項目Data(i).mstrName, "*", "")
-                            dtbTilet_Rowwk("FROM") = "自由選択"
-                            dtbTilet_Rowwk("TO") = ""
-                            dtbTilet_Rowwk("TOFLAG") = 0
-                            dtbTitle.Rows.Add(dtbTilet_Rowwk)
+                            dtbTitle_Rowwk = dtbTitle.NewRow
+                            dtbTitle_Rowwk("POSY") = .gudt項目Data(i).mintPosY
+                            dtbTitle_Rowwk("NAME") = Replace(.gudt項目Data(i).mstrName, "*", "")
+                            dtbTitle_Rowwk("FROM") = "自由選択"
+                            dtbTitle_Rowwk("TO") = ""
+                            dtbTitle_Rowwk("TOFLAG") = 0
+                            dtbTitle.Rows.Add(dtbTitle_Rowwk)
                         End If
 
                     ' The year-month condition depends on whether lbl年月 is visible on the
@@ -1009,307 +1008,307 @@ Public Class RptYA0304_Out
                     Case 2
                         If gFrmプリント範囲.lbl年月.Visible Then
                             intJ = intJ + 1
-                            dtbTilet_Rowwk = dtbTitle.NewRow
-                            dtbTilet_Rowwk("POSY") = .gudt項目Data(i).mintPosY
-                            dtbTilet_Rowwk("NAME") = Replace(.gudt項目Data(i).mstrName, "*", "")
-                            dtbTilet_Rowwk("FROM") = gFrmプリント範囲.txt年月From.Text
-                            dtbTilet_Rowwk("TO") = gFrmプリント範囲.txt年月To.Text
-                            dtbTilet_Rowwk("TOFLAG") = .gudt項目Data(i).mintToTxtFlag
-                            dtbTitle.Rows.Add(dtbTilet_Rowwk)
+                            dtbTitle_Rowwk = dtbTitle.NewRow
+                            dtbTitle_Rowwk("POSY") = .gudt項目Data(i).mintPosY
+                            dtbTitle_Rowwk("NAME") = Replace(.gudt項目Data(i).mstrName, "*", "")
+                            dtbTitle_Rowwk("FROM") = gFrmプリント範囲.txt年月From.Text
+                            dtbTitle_Rowwk("TO") = gFrmプリント範囲.txt年月To.Text
+                            dtbTitle_Rowwk("TOFLAG") = .gudt項目Data(i).mintToTxtFlag
+                            dtbTitle.Rows.Add(dtbTitle_Rowwk)
                         End If
                     Case 3
                         '日付
                         If .gudt項目Data(i).mintFlag = 1 Then
                             intJ = intJ + 1
-                            dtbTilet_Rowwk = dtbTitle.NewRow
-                            dtbTilet_Rowwk("POSY") = .gudt項目Data(i).mintPosY
-                            dtbTilet_Rowwk("NAME") = Replace(.gudt項目Data(i).mstrName, "*", "")
-                            dtbTilet_Rowwk("FROM") = gFrmプリント範囲.txt日付From.Text
+                            dtbTitle_Rowwk = dtbTitle.NewRow
+                            dtbTitle_Rowwk("POSY") = .gudt項目Data(i).mintPosY
+                            dtbTitle_Rowwk("NAME") = Replace(.gudt項目Data(i).mstrName, "*", "")
+                            dtbTitle_Rowwk("FROM") = gFrmプリント範囲.txt日付From.Text
                             ' The date To part is stored only when its text box is visible on the
                             ' form. Otherwise the row prints the From date alone.
                             If gFrmプリント範囲.txt日付To.Visible = True Then
-                                dtbTilet_Rowwk("TO") = gFrmプリント範囲.txt日付To.Text
-                                dtbTilet_Rowwk("TOFLAG") = .gudt項目Data(i).mintToTxtFlag
+                                dtbTitle_Rowwk("TO") = gFrmプリント範囲.txt日付To.Text
+                                dtbTitle_Rowwk("TOFLAG") = .gudt項目Data(i).mintToTxtFlag
                             End If
-                            dtbTitle.Rows.Add(dtbTilet_Rowwk)
+                            dtbTitle.Rows.Add(dtbTitle_Rowwk)
                         End If
 
                     Case 4
                         If .gudt項目Data(i).mintFlag = 1 Then
                             intJ = intJ + 1
-                            dtbTilet_Rowwk = dtbTitle.NewRow
-                            dtbTilet_Rowwk("POSY") = .gudt項目Data(i).mintPosY
-                            dtbTilet_Rowwk("NAME") = Replace(.gudt項目Data(i).mstrName, "*", "")
-                            dtbTilet_Rowwk("FROM") = gFrmプリント範囲.txt大分類From.Text
-                            dtbTilet_Rowwk("TO") = gFrmプリント範囲.txt大分類To.Text
-                            dtbTilet_Rowwk("TOFLAG") = .gudt項目Data(i).mintToTxtFlag
-                            dtbTitle.Rows.Add(dtbTilet_Rowwk)
+                            dtbTitle_Rowwk = dtbTitle.NewRow
+                            dtbTitle_Rowwk("POSY") = .gudt項目Data(i).mintPosY
+                            dtbTitle_Rowwk("NAME") = Replace(.gudt項目Data(i).mstrName, "*", "")
+                            dtbTitle_Rowwk("FROM") = gFrmプリント範囲.txt大分類From.Text
+                            dtbTitle_Rowwk("TO") = gFrmプリント範囲.txt大分類To.Text
+                            dtbTitle_Rowwk("TOFLAG") = .gudt項目Data(i).mintToTxtFlag
+                            dtbTitle.Rows.Add(dtbTitle_Rowwk)
                         End If
 
                     Case 5
                         If .gudt項目Data(i).mintFlag = 1 Then
                             intJ = intJ + 1
-                            dtbTilet_Rowwk = dtbTitle.NewRow
-                            dtbTilet_Rowwk("POSY") = .gudt項目Data(i).mintPosY
-                            dtbTilet_Rowwk("NAME") = Replace(.gudt項目Data(i).mstrName, "*", "")
-                            dtbTilet_Rowwk("FROM") = gFrmプリント範囲.txt分類From.Text
-                            dtbTilet_Rowwk("TO") = gFrmプリント範囲.txt分類To.Text
-                            dtbTilet_Rowwk("TOFLAG") = .gudt項目Data(i).mintToTxtFlag
-                            dtbTitle.Rows.Add(dtbTilet_Rowwk)
+                            dtbTitle_Rowwk = dtbTitle.NewRow
+                            dtbTitle_Rowwk("POSY") = .gudt項目Data(i).mintPosY
+                            dtbTitle_Rowwk("NAME") = Replace(.gudt項目Data(i).mstrName, "*", "")
+                            dtbTitle_Rowwk("FROM") = gFrmプリント範囲.txt分類From.Text
+                            dtbTitle_Rowwk("TO") = gFrmプリント範囲.txt分類To.Text
+                            dtbTitle_Rowwk("TOFLAG") = .gudt項目Data(i).mintToTxtFlag
+                            dtbTitle.Rows.Add(dtbTitle_Rowwk)
                         End If
 
                     Case 6
                         '部門
                         If .gudt項目Data(i).mintFlag = 1 Then
                             intJ = intJ + 1
-                            dtbTilet_Rowwk = dtbTitle.NewRow
-                            dtbTilet_Rowwk("POSY") = .gudt項目Data(i).mintPosY
-                            dtbTilet_Rowwk("NAME") = Replace(.gudt項目Data(i).mstrName, "*", "")
-                            dtbTilet_Rowwk("FROM") = gFrmプリント範囲.txt部門From.Text
-                            dtbTilet_Rowwk("TO") = gFrmプリント範囲.txt部門To.Text
-                            dtbTilet_Rowwk("TOFLAG") = .gudt項目Data(i).mintToTxtFlag
-                            dtbTitle.Rows.Add(dtbTilet_Rowwk)
+                            dtbTitle_Rowwk = dtbTitle.NewRow
+                            dtbTitle_Rowwk("POSY") = .gudt項目Data(i).mintPosY
+                            dtbTitle_Rowwk("NAME") = Replace(.gudt項目Data(i).mstrName, "*", "")
+                            dtbTitle_Rowwk("FROM") = gFrmプリント範囲.txt部門From.Text
+                            dtbTitle_Rowwk("TO") = gFrmプリント範囲.txt部門To.Text
+                            dtbTitle_Rowwk("TOFLAG") = .gudt項目Data(i).mintToTxtFlag
+                            dtbTitle.Rows.Add(dtbTitle_Rowwk)
                         End If
                         ' A flag of 10 or 11 means free selection. Instead of a range, one row is
                         ' stored with the fixed text 自由選択, an empty To and TOFLAG 0.
                         If .gudt項目Data(i).mintFlag = 10 Or .gudt項目Data(i).mintFlag = 11 Then
                             intJ = intJ + 1
-                            dtbTilet_Rowwk = dtbTitle.NewRow
-                            dtbTilet_Rowwk("POSY") = .gudt項目Data(i).mintPosY
-                            dtbTilet_Rowwk("NAME") = Replace(.gudt項目Data(i).mstrName, "*", "")
-                            dtbTilet_Rowwk("FROM") = "自由選択"
-                            dtbTilet_Rowwk("TO") = ""
-                            dtbTilet_Rowwk("TOFLAG") = 0
-                            dtbTitle.Rows.Add(dtbTilet_Rowwk)
+                            dtbTitle_Rowwk = dtbTitle.NewRow
+                            dtbTitle_Rowwk("POSY") = .gudt項目Data(i).mintPosY
+                            dtbTitle_Rowwk("NAME") = Replace(.gudt項目Data(i).mstrName, "*", "")
+                            dtbTitle_Rowwk("FROM") = "自由選択"
+                            dtbTitle_Rowwk("TO") = ""
+                            dtbTitle_Rowwk("TOFLAG") = 0
+                            dtbTitle.Rows.Add(dtbTitle_Rowwk)
                         End If
                     Case 7
                         '仕入先
                         If .gudt項目Data(i).mintFlag = 1 Then
                             intJ = intJ + 1
-                            dtbTilet_Rowwk = dtbTitle.NewRow
-                            dtbTilet_Rowwk("POSY") = .gudt項目Data(i).mintPosY
-                            dtbTilet_Rowwk("NAME") = Replace(.gudt項目Data(i).mstrName, "*", "")
-                            dtbTilet_Rowwk("FROM") = gFrmプリント範囲.txt仕入先From.Text
-                            dtbTilet_Rowwk("TO") = gFrmプリント範囲.txt仕入先To.Text
-                            dtbTilet_Rowwk("TOFLAG") = .gudt項目Data(i).mintToTxtFlag
-                            dtbTitle.Rows.Add(dtbTilet_Rowwk)
+                            dtbTitle_Rowwk = dtbTitle.NewRow
+                            dtbTitle_Rowwk("POSY") = .gudt項目Data(i).mintPosY
+                            dtbTitle_Rowwk("NAME") = Replace(.gudt項目Data(i).mstrName, "*", "")
+                            dtbTitle_Rowwk("FROM") = gFrmプリント範囲.txt仕入先From.Text
+                            dtbTitle_Rowwk("TO") = gFrmプリント範囲.txt仕入先To.Text
+                            dtbTitle_Rowwk("TOFLAG") = .gudt項目Data(i).mintToTxtFlag
+                            dtbTitle.Rows.Add(dtbTitle_Rowwk)
                         End If
                         If .gudt項目Data(i).mintFlag = 10 Or .gudt項目Data(i).mintFlag = 11 Then
                             intJ = intJ + 1
-                            dtbTilet_Rowwk = dtbTitle.NewRow
-                            dtbTilet_Rowwk("POSY") = .gudt項目Data(i).mintPosY
-                            dtbTilet_Rowwk("NAME") = Replace(.gudt項目Data(i).mstrName, "*", "")
-                            dtbTilet_Rowwk("FROM") = "自由選択"
-                            dtbTilet_Rowwk("TO") = ""
-                            dtbTilet_Rowwk("TOFLAG") = 0
-                            dtbTitle.Rows.Add(dtbTilet_Rowwk)
+                            dtbTitle_Rowwk = dtbTitle.NewRow
+                            dtbTitle_Rowwk("POSY") = .gudt項目Data(i).mintPosY
+                            dtbTitle_Rowwk("NAME") = Replace(.gudt項目Data(i).mstrName, "*", "")
+                            dtbTitle_Rowwk("FROM") = "自由選択"
+                            dtbTitle_Rowwk("TO") = ""
+                            dtbTitle_Rowwk("TOFLAG") = 0
+                            dtbTitle.Rows.Add(dtbTitle_Rowwk)
                         End If
                     Case 8
                         'メーカー
                         If .gudt項目Data(i).mintFlag = 1 Then
                             intJ = intJ + 1
-                            dtbTilet_Rowwk = dtbTitle.NewRow
-                            dtbTilet_Rowwk("POSY") = .gudt項目Data(i).mintPosY
-                            dtbTilet_Rowwk("NAME") = Replace(.gudt項目Data(i).mstrName, "*", "")
-                            dtbTilet_Rowwk("FROM") = gFrmプリント範囲.txtメーカーFrom.Text
-                            dtbTilet_Rowwk("TO") = gFrmプリント範囲.txtメーカーTo.Text
-                            dtbTilet_Rowwk("TOFLAG") = .gudt項目Data(i).mintToTxtFlag
-                            dtbTitle.Rows.Add(dtbTilet_Rowwk)
+                            dtbTitle_Rowwk = dtbTitle.NewRow
+                            dtbTitle_Rowwk("POSY") = .gudt項目Data(i).mintPosY
+                            dtbTitle_Rowwk("NAME") = Replace(.gudt項目Data(i).mstrName, "*", "")
+                            dtbTitle_Rowwk("FROM") = gFrmプリント範囲.txtメーカーFrom.Text
+                            dtbTitle_Rowwk("TO") = gFrmプリント範囲.txtメーカーTo.Text
+                            dtbTitle_Rowwk("TOFLAG") = .gudt項目Data(i).mintToTxtFlag
+                            dtbTitle.Rows.Add(dtbTitle_Rowwk)
                         End If
                         If .gudt項目Data(i).mintFlag = 10 Or .gudt項目Data(i).mintFlag = 11 Then
                             intJ = intJ + 1
-                            dtbTilet_Rowwk = dtbTitle.NewRow
-                            dtbTilet_Rowwk("POSY") = .gudt項目Data(i).mintPosY
-                            dtbTilet_Rowwk("NAME") = Replace(.gudt項目Data(i).mstrName, "*", "")
-                            dtbTilet_Rowwk("FROM") = "自由選択"
-                            dtbTilet_Rowwk("TO") = ""
-                            dtbTilet_Rowwk("TOFLAG") = 0
-                            dtbTitle.Rows.Add(dtbTilet_Rowwk)
+                            dtbTitle_Rowwk = dtbTitle.NewRow
+                            dtbTitle_Rowwk("POSY") = .gudt項目Data(i).mintPosY
+                            dtbTitle_Rowwk("NAME") = Replace(.gudt項目Data(i).mstrName, "*", "")
+                            dtbTitle_Rowwk("FROM") = "自由選択"
+                            dtbTitle_Rowwk("TO") = ""
+                            dtbTitle_Rowwk("TOFLAG") = 0
+                            dtbTitle.Rows.Add(dtbTitle_Rowwk)
                         End If
                     Case 9
                         'Rem 品番
                         If .gudt項目Data(i).mintFlag = 1 Then
                             intJ = intJ + 1
-                            dtbTilet_Rowwk = dtbTitle.NewRow
-                            dtbTilet_Rowwk("POSY") = .gudt項目Data(i).mintPosY
-                            dtbTilet_Rowwk("NAME") = Replace(.gudt項目Data(i).mstrName, "*", "")
-                            dtbTilet_Rowwk("FROM") = gFrmプリント範囲.txt商品From.Text
-                            dtbTilet_Rowwk("TO") = gFrmプリント範囲.txt商品To.Text
-                            dtbTilet_Rowwk("TOFLAG") = .gudt項目Data(i).mintToTxtFlag
-                            dtbTitle.Rows.Add(dtbTilet_Rowwk)
+                            dtbTitle_Rowwk = dtbTitle.NewRow
+                            dtbTitle_Rowwk("POSY") = .gudt項目Data(i).mintPosY
+                            dtbTitle_Rowwk("NAME") = Replace(.gudt項目Data(i).mstrName, "*", "")
+                            dtbTitle_Rowwk("FROM") = gFrmプリント範囲.txt商品From.Text
+                            dtbTitle_Rowwk("TO") = gFrmプリント範囲.txt商品To.Text
+                            dtbTitle_Rowwk("TOFLAG") = .gudt項目Data(i).mintToTxtFlag
+                            dtbTitle.Rows.Add(dtbTitle_Rowwk)
                         End If
                     Case 10
                         'Rem 得意先
                         If .gudt項目Data(i).mintFlag = 1 Then
                             intJ = intJ + 1
-                            dtbTilet_Rowwk = dtbTitle.NewRow
-                            dtbTilet_Rowwk("POSY") = .gudt項目Data(i).mintPosY
-                            dtbTilet_Rowwk("NAME") = Replace(.gudt項目Data(i).mstrName, "*", "")
-                            dtbTilet_Rowwk("FROM") = gFrmプリント範囲.txt得意先From.Text
-                            dtbTilet_Rowwk("TO") = gFrmプリント範囲.txt得意先To.Text
-                            dtbTilet_Rowwk("TOFLAG") = .gudt項目Data(i).mintToTxtFlag
-                            dtbTitle.Rows.Add(dtbTilet_Rowwk)
+                            dtbTitle_Rowwk = dtbTitle.NewRow
+                            dtbTitle_Rowwk("POSY") = .gudt項目Data(i).mintPosY
+                            dtbTitle_Rowwk("NAME") = Replace(.gudt項目Data(i).mstrName, "*", "")
+                            dtbTitle_Rowwk("FROM") = gFrmプリント範囲.txt得意先From.Text
+                            dtbTitle_Rowwk("TO") = gFrmプリント範囲.txt得意先To.Text
+                            dtbTitle_Rowwk("TOFLAG") = .gudt項目Data(i).mintToTxtFlag
+                            dtbTitle.Rows.Add(dtbTitle_Rowwk)
                         End If
 
                     Case 11
                         '担当者
                         If .gudt項目Data(i).mintFlag = 1 Then
                             intJ = intJ + 1
-                            dtbTilet_Rowwk = dtbTitle.NewRow
-                            dtbTilet_Rowwk("POSY") = .gudt項目Data(i).mintPosY
-                            dtbTilet_Rowwk("NAME") = Replace(.gudt項目Data(i).mstrName, "*", "")
-                            dtbTilet_Rowwk("FROM") = gFrmプリント範囲.txt担当者From.Text
-                            dtbTilet_Rowwk("TO") = gFrmプリント範囲.txt担当者To.Text
-                            dtbTilet_Rowwk("TOFLAG") = .gudt項目Data(i).mintToTxtFlag
-                            dtbTitle.Rows.Add(dtbTilet_Rowwk)
+                            dtbTitle_Rowwk = dtbTitle.NewRow
+                            dtbTitle_Rowwk("POSY") = .gudt項目Data(i).mintPosY
+                            dtbTitle_Rowwk("NAME") = Replace(.gudt項目Data(i).mstrName, "*", "")
+                            dtbTitle_Rowwk("FROM") = gFrmプリント範囲.txt担当者From.Text
+                            dtbTitle_Rowwk("TO") = gFrmプリント範囲.txt担当者To.Text
+                            dtbTitle_Rowwk("TOFLAG") = .gudt項目Data(i).mintToTxtFlag
+                            dtbTitle.Rows.Add(dtbTitle_Rowwk)
                         End If
                     Case 12
                         'Rem クラス
                         If .gudt項目Data(i).mintFlag = 1 Then
                             intJ = intJ + 1
-                            dtbTilet_Rowwk = dtbTitle.NewRow
-                            dtbTilet_Rowwk("POSY") = .gudt項目Data(i).mintPosY
-                            dtbTilet_Rowwk("NAME") = Replace(.gudt項目Data(i).mstrName, "*", "")
-                            dtbTilet_Rowwk("FROM") = gFrmプリント範囲.txtクラスFrom.Text
-                            dtbTilet_Rowwk("TO") = gFrmプリント範囲.txtクラスTo.Text
-                            dtbTilet_Rowwk("TOFLAG") = .gudt項目Data(i).mintToTxtFlag
-                            dtbTitle.Rows.Add(dtbTilet_Rowwk)
+                            dtbTitle_Rowwk = dtbTitle.NewRow
+                            dtbTitle_Rowwk("POSY") = .gudt項目Data(i).mintPosY
+                            dtbTitle_Rowwk("NAME") = Replace(.gudt項目Data(i).mstrName, "*", "")
+                            dtbTitle_Rowwk("FROM") = gFrmプリント範囲.txtクラスFrom.Text
+                            dtbTitle_Rowwk("TO") = gFrmプリント範囲.txtクラスTo.Text
+                            dtbTitle_Rowwk("TOFLAG") = .gudt項目Data(i).mintToTxtFlag
+                            dtbTitle.Rows.Add(dtbTitle_Rowwk)
                         End If
 
                     Case 13
                         '委託
                         If .gudt項目Data(i).mintFlag = 1 Then
                             intJ = intJ + 1
-                            dtbTilet_Rowwk = dtbTitle.NewRow
-                            dtbTilet_Rowwk("POSY") = .gudt項目Data(i).mintPosY
-                            dtbTilet_Rowwk("NAME") = Replace(.gudt項目Data(i).mstrName, "*", "")
-                            dtbTilet_Rowwk("FROM") = gFrmプリント範囲.txt委託From.Text
-                            dtbTilet_Rowwk("TO") = gFrmプリント範囲.txt委託To.Text
-                            dtbTilet_Rowwk("TOFLAG") = .gudt項目Data(i).mintToTxtFlag
-                            dtbTitle.Rows.Add(dtbTilet_Rowwk)
+                            dtbTitle_Rowwk = dtbTitle.NewRow
+                            dtbTitle_Rowwk("POSY") = .gudt項目Data(i).mintPosY
+                            dtbTitle_Rowwk("NAME") = Replace(.gudt項目Data(i).mstrName, "*", "")
+                            dtbTitle_Rowwk("FROM") = gFrmプリント範囲.txt委託From.Text
+                            dtbTitle_Rowwk("TO") = gFrmプリント範囲.txt委託To.Text
+                            dtbTitle_Rowwk("TOFLAG") = .gudt項目Data(i).mintToTxtFlag
+                            dtbTitle.Rows.Add(dtbTitle_Rowwk)
                         End If
                     Case 14
                         'レポート
                         If .gudt項目Data(i).mintFlag = 1 Then
                             intJ = intJ + 1
-                            dtbTilet_Rowwk = dtbTitle.NewRow
-                            dtbTilet_Rowwk("POSY") = .gudt項目Data(i).mintPosY
-                            dtbTilet_Rowwk("NAME") = Replace(.gudt項目Data(i).mstrName, "*", "")
-                            dtbTilet_Rowwk("FROM") = gFrmプリント範囲.txtレポートFrom.Text
-                            dtbTilet_Rowwk("TO") = gFrmプリント範囲.txtレポートTo.Text
-                            dtbTilet_Rowwk("TOFLAG") = .gudt項目Data(i).mintToTxtFlag
-                            dtbTitle.Rows.Add(dtbTilet_Rowwk)
+                            dtbTitle_Rowwk = dtbTitle.NewRow
+                            dtbTitle_Rowwk("POSY") = .gudt項目Data(i).mintPosY
+                            dtbTitle_Rowwk("NAME") = Replace(.gudt項目Data(i).mstrName, "*", "")
+                            dtbTitle_Rowwk("FROM") = gFrmプリント範囲.txtレポートFrom.Text
+                            dtbTitle_Rowwk("TO") = gFrmプリント範囲.txtレポートTo.Text
+                            dtbTitle_Rowwk("TOFLAG") = .gudt項目Data(i).mintToTxtFlag
+                            dtbTitle.Rows.Add(dtbTitle_Rowwk)
                         End If
                     Case 15
                         'レジ
                         If .gudt項目Data(i).mintFlag = 1 Then
                             intJ = intJ + 1
-                            dtbTilet_Rowwk = dtbTitle.NewRow
-                            dtbTilet_Rowwk("POSY") = .gudt項目Data(i).mintPosY
-                            dtbTilet_Rowwk("NAME") = Replace(.gudt項目Data(i).mstrName, "*", "")
-                            dtbTilet_Rowwk("FROM") = gFrmプリント範囲.txtレジFrom.Text
-                            dtbTilet_Rowwk("TO") = gFrmプリント範囲.txtレジTo.Text
-                            dtbTilet_Rowwk("TOFLAG") = .gudt項目Data(i).mintToTxtFlag
-                            dtbTitle.Rows.Add(dtbTilet_Rowwk)
+                            dtbTitle_Rowwk = dtbTitle.NewRow
+                            dtbTitle_Rowwk("POSY") = .gudt項目Data(i).mintPosY
+                            dtbTitle_Rowwk("NAME") = Replace(.gudt項目Data(i).mstrName, "*", "")
+                            dtbTitle_Rowwk("FROM") = gFrmプリント範囲.txtレジFrom.Text
+                            dtbTitle_Rowwk("TO") = gFrmプリント範囲.txtレジTo.Text
+                            dtbTitle_Rowwk("TOFLAG") = .gudt項目Data(i).mintToTxtFlag
+                            dtbTitle.Rows.Add(dtbTitle_Rowwk)
                         End If
                     Case 16
                         If .gudt項目Data(i).mintFlag = 1 Then
                             intJ = intJ + 1
-                            dtbTilet_Rowwk = dtbTitle.NewRow
-                            dtbTilet_Rowwk("POSY") = .gudt項目Data(i).mintPosY
-                            dtbTilet_Rowwk("NAME") = Replace(.gudt項目Data(i).mstrName, "*", "")
-                            dtbTilet_Rowwk("FROM") = gFrmプリント範囲.txt品番From.Text
-                            dtbTilet_Rowwk("TO") = gFrmプリント範囲.txt品番to.Text
-                            dtbTilet_Rowwk("TOFLAG") = .gudt項目Data(i).mintToTxtFlag
-                            dtbTitle.Rows.Add(dtbTilet_Rowwk)
+                            dtbTitle_Rowwk = dtbTitle.NewRow
+                            dtbTitle_Rowwk("POSY") = .gudt項目Data(i).mintPosY
+                            dtbTitle_Rowwk("NAME") = Replace(.gudt項目Data(i).mstrName, "*", "")
+                            dtbTitle_Rowwk("FROM") = gFrmプリント範囲.txt品番From.Text
+                            dtbTitle_Rowwk("TO") = gFrmプリント範囲.txt品番To.Text
+                            dtbTitle_Rowwk("TOFLAG") = .gudt項目Data(i).mintToTxtFlag
+                            dtbTitle.Rows.Add(dtbTitle_Rowwk)
                         End If
                     Case 17
                         If .gudt項目Data(i).mintFlag = 1 Then
                             intJ = intJ + 1
-                            dtbTilet_Rowwk = dtbTitle.NewRow
-                            dtbTilet_Rowwk("POSY") = .gudt項目Data(i).mintPosY
-                            dtbTilet_Rowwk("NAME") = Replace(.gudt項目Data(i).mstrName, "*", "")
-                            dtbTilet_Rowwk("FROM") = gFrmプリント範囲.txtカラーFrom.Text
-                            dtbTilet_Rowwk("TO") = gFrmプリント範囲.txtカラーTo.Text
-                            dtbTilet_Rowwk("TOFLAG") = .gudt項目Data(i).mintToTxtFlag
-                            dtbTitle.Rows.Add(dtbTilet_Rowwk)
+                            dtbTitle_Rowwk = dtbTitle.NewRow
+                            dtbTitle_Rowwk("POSY") = .gudt項目Data(i).mintPosY
+                            dtbTitle_Rowwk("NAME") = Replace(.gudt項目Data(i).mstrName, "*", "")
+                            dtbTitle_Rowwk("FROM") = gFrmプリント範囲.txtカラーFrom.Text
+                            dtbTitle_Rowwk("TO") = gFrmプリント範囲.txtカラーTo.Text
+                            dtbTitle_Rowwk("TOFLAG") = .gudt項目Data(i).mintToTxtFlag
+                            dtbTitle.Rows.Add(dtbTitle_Rowwk)
                         End If
                     Case 18
                         If .gudt項目Data(i).mintFlag = 1 Then
                             intJ = intJ + 1
-                            dtbTilet_Rowwk = dtbTitle.NewRow
-                            dtbTilet_Rowwk("POSY") = .gudt項目Data(i).mintPosY
-                            dtbTilet_Rowwk("NAME") = Replace(.gudt項目Data(i).mstrName, "*", "")
-                            dtbTilet_Rowwk("FROM") = gFrmプリント範囲.txtサイズFrom.Text
-                            dtbTilet_Rowwk("TO") = gFrmプリント範囲.txtサイズTo.Text
-                            dtbTilet_Rowwk("TOFLAG") = .gudt項目Data(i).mintToTxtFlag
-                            dtbTitle.Rows.Add(dtbTilet_Rowwk)
+                            dtbTitle_Rowwk = dtbTitle.NewRow
+                            dtbTitle_Rowwk("POSY") = .gudt項目Data(i).mintPosY
+                            dtbTitle_Rowwk("NAME") = Replace(.gudt項目Data(i).mstrName, "*", "")
+                            dtbTitle_Rowwk("FROM") = gFrmプリント範囲.txtサイズFrom.Text
+                            dtbTitle_Rowwk("TO") = gFrmプリント範囲.txtサイズTo.Text
+                            dtbTitle_Rowwk("TOFLAG") = .gudt項目Data(i).mintToTxtFlag
+                            dtbTitle.Rows.Add(dtbTitle_Rowwk)
                         End If
                     Case 19
                         '季節
                         If .gudt項目Data(i).mintFlag = 1 Then
                             intJ = intJ + 1
-                            dtbTilet_Rowwk = dtbTitle.NewRow
-                            dtbTilet_Rowwk("POSY") = .gudt項目Data(i).mintPosY
-                            dtbTilet_Rowwk("NAME") = Replace(.gudt項目Data(i).mstrName, "*", "")
-                            dtbTilet_Rowwk("FROM") = gFrmプリント範囲.txt季節From.Text
-                            dtbTilet_Rowwk("TO") = gFrmプリント範囲.txt季節To.Text
-                            dtbTilet_Rowwk("TOFLAG") = .gudt項目Data(i).mintToTxtFlag
-                            dtbTitle.Rows.Add(dtbTilet_Rowwk)
+                            dtbTitle_Rowwk = dtbTitle.NewRow
+                            dtbTitle_Rowwk("POSY") = .gudt項目Data(i).mintPosY
+                            dtbTitle_Rowwk("NAME") = Replace(.gudt項目Data(i).mstrName, "*", "")
+                            dtbTitle_Rowwk("FROM") = gFrmプリント範囲.txt季節From.Text
+                            dtbTitle_Rowwk("TO") = gFrmプリント範囲.txt季節To.Text
+                            dtbTitle_Rowwk("TOFLAG") = .gudt項目Data(i).mintToTxtFlag
+                            dtbTitle.Rows.Add(dtbTitle_Rowwk)
                         End If
                         If .gudt項目Data(i).mintFlag = 10 Or .gudt項目Data(i).mintFlag = 11 Then
                             intJ = intJ + 1
-                            dtbTilet_Rowwk = dtbTitle.NewRow
-                            dtbTilet_Rowwk("POSY") = .gudt項目Data(i).mintPosY
-                            dtbTilet_Rowwk("NAME") = Replace(.gudt項目Data(i).mstrName, "*", "")
-                            dtbTilet_Rowwk("FROM") = "自由選択"
-                            dtbTilet_Rowwk("TO") = ""
-                            dtbTilet_Rowwk("TOFLAG") = 0
-                            dtbTitle.Rows.Add(dtbTilet_Rowwk)
+                            dtbTitle_Rowwk = dtbTitle.NewRow
+                            dtbTitle_Rowwk("POSY") = .gudt項目Data(i).mintPosY
+                            dtbTitle_Rowwk("NAME") = Replace(.gudt項目Data(i).mstrName, "*", "")
+                            dtbTitle_Rowwk("FROM") = "自由選択"
+                            dtbTitle_Rowwk("TO") = ""
+                            dtbTitle_Rowwk("TOFLAG") = 0
+                            dtbTitle.Rows.Add(dtbTitle_Rowwk)
                         End If
                     Case 20
                         If .gudt項目Data(i).mintFlag = 1 Then
                             intJ = intJ + 1
-                            dtbTilet_Rowwk = dtbTitle.NewRow
-                            dtbTilet_Rowwk("POSY") = .gudt項目Data(i).mintPosY
-                            dtbTilet_Rowwk("NAME") = Replace(.gudt項目Data(i).mstrName, "*", "")
-                            dtbTilet_Rowwk("FROM") = gFrmプリント範囲.txt年月日From.Text
-                            dtbTilet_Rowwk("TO") = gFrmプリント範囲.txt年月日To.Text
-                            dtbTilet_Rowwk("TOFLAG") = .gudt項目Data(i).mintToTxtFlag
-                            dtbTitle.Rows.Add(dtbTilet_Rowwk)
+                            dtbTitle_Rowwk = dtbTitle.NewRow
+                            dtbTitle_Rowwk("POSY") = .gudt項目Data(i).mintPosY
+                            dtbTitle_Rowwk("NAME") = Replace(.gudt項目Data(i).mstrName, "*", "")
+                            dtbTitle_Rowwk("FROM") = gFrmプリント範囲.txt年月日From.Text
+                            dtbTitle_Rowwk("TO") = gFrmプリント範囲.txt年月日To.Text
+                            dtbTitle_Rowwk("TOFLAG") = .gudt項目Data(i).mintToTxtFlag
+                            dtbTitle.Rows.Add(dtbTitle_Rowwk)
                         End If
                     Case 21
                         If .gudt項目Data(i).mintFlag = 1 Then
                             intJ = intJ + 1
-                            dtbTilet_Rowwk = dtbTitle.NewRow
-                            dtbTilet_Rowwk("POSY") = .gudt項目Data(i).mintPosY
-                            dtbTilet_Rowwk("NAME") = Replace(.gudt項目Data(i).mstrName, "*", "")
-                            dtbTilet_Rowwk("FROM") = gFrmプリント範囲.txt年月日２From.Text
-                            dtbTilet_Rowwk("TO") = gFrmプリント範囲.txt年月日２To.Text
-                            dtbTilet_Rowwk("TOFLAG") = .gudt項目Data(i).mintToTxtFlag
-                            dtbTitle.Rows.Add(dtbTilet_Rowwk)
+                            dtbTitle_Rowwk = dtbTitle.NewRow
+                            dtbTitle_Rowwk("POSY") = .gudt項目Data(i).mintPosY
+                            dtbTitle_Rowwk("NAME") = Replace(.gudt項目Data(i).mstrName, "*", "")
+                            dtbTitle_Rowwk("FROM") = gFrmプリント範囲.txt年月日２From.Text
+                            dtbTitle_Rowwk("TO") = gFrmプリント範囲.txt年月日２To.Text
+                            dtbTitle_Rowwk("TOFLAG") = .gudt項目Data(i).mintToTxtFlag
+                            dtbTitle.Rows.Add(dtbTitle_Rowwk)
                         End If
                     Case 22
                         If .gudt項目Data(i).mintFlag = 1 Then
                             intJ = intJ + 1
-                            dtbTilet_Rowwk = dtbTitle.NewRow
-                            dtbTilet_Rowwk("POSY") = .gudt項目Data(i).mintPosY
-                            dtbTilet_Rowwk("NAME") = Replace(.gudt項目Data(i).mstrName, "*", "")
-                            dtbTilet_Rowwk("FROM") = gFrmプリント範囲.txt年月日３From.Text
-                            dtbTilet_Rowwk("TO") = gFrmプリント範囲.txt年月日３To.Text
-                            dtbTilet_Rowwk("TOFLAG") = .gudt項目Data(i).mintToTxtFlag
-                            dtbTitle.Rows.Add(dtbTilet_Rowwk)
+                            dtbTitle_Rowwk = dtbTitle.NewRow
+                            dtbTitle_Rowwk("POSY") = .gudt項目Data(i).mintPosY
+                            dtbTitle_Rowwk("NAME") = Replace(.gudt項目Data(i).mstrName, "*", "")
+                            dtbTitle_Rowwk("FROM") = gFrmプリント範囲.txt年月日３From.Text
+                            dtbTitle_Rowwk("TO") = gFrmプリント範囲.txt年月日３To.Text
+                            dtbTitle_Rowwk("TOFLAG") = .gudt項目Data(i).mintToTxtFlag
+                            dtbTitle.Rows.Add(dtbTitle_Rowwk)
                         End If
                     Case 23
                         If .gudt項目Data(i).mintFlag = 1 Then
                             intJ = intJ + 1
-                            dtbTilet_Rowwk = dtbTitle.NewRow
-                            dtbTilet_Rowwk("POSY") = .gudt項目Data(i).mintPosY
-                            dtbTilet_Rowwk("NAME") = Replace(.gudt項目Data(i).mstrName, "*", "")
-                            dtbTilet_Rowwk("FROM") = gFrmプリント範囲.txt年月日４From.Text
-                            dtbTilet_Rowwk("TO") = gFrmプリント範囲.txt年月日４To.Text
-                            dtbTilet_Rowwk("TOFLAG") = .gudt項目Data(i).mintToTxtFlag
-                            dtbTitle.Rows.Add(dtbTilet_Rowwk)
+                            dtbTitle_Rowwk = dtbTitle.NewRow
+                            dtbTitle_Rowwk("POSY") = .gudt項目Data(i).mintPosY
+                            dtbTitle_Rowwk("NAME") = Replace(.gudt項目Data(i).mstrName, "*", "")
+                            dtbTitle_Rowwk("FROM") = gFrmプリント範囲.txt年月日４From.Text
+                            dtbTitle_Rowwk("TO") = gFrmプリント範囲.txt年月日４To.Text
+                            dtbTitle_Rowwk("TOFLAG") = .gudt項目Data(i).mintToTxtFlag
+                            dtbTitle.Rows.Add(dtbTitle_Rowwk)
                         End If
                 End Select
             End With
@@ -1322,7 +1321,7 @@ Public Class RptYA0304_Out
     ''' </summary>
     Private Sub Sub検索条件設定(ByVal dtbTitle As DataTable, ByVal intmax As Integer)
         Dim i As Integer
-        Dim dtbTilet_Rowwk As DataRow
+        Dim dtbTitle_Rowwk As DataRow
 
         ' Each row goes to a label slot by its position after sorting, not by which condition
         ' produced it. Row 0 fills lbl1, row 1 fills lbl2, and so on, so the case comments below
@@ -1332,122 +1331,122 @@ Public Class RptYA0304_Out
         For i = 0 To intmax
             ' Rows(i) follows the table's row order, which the sorted copy made equal to POSY
             ' order.
-            dtbTilet_Rowwk = dtbTitle.Rows(i)
+            dtbTitle_Rowwk = dtbTitle.Rows(i)
             Select Case i
                 Case 0
                     '店舗
-                    If CInt(dtbTilet_Rowwk("TOFLAG")) = 1 Then
+                    If CInt(dtbTitle_Rowwk("TOFLAG")) = 1 Then
                         ' The "Kara" separator and the To value are shown only when TOFLAG is 1.
                         ' Rows stored without a To part read TOFLAG as the column default 0, so
                         ' they print the name and From value alone.
                         Me.lbl1Kara.Visible = True
                         Me.lbl1To.Visible = True
-                        Me.lbl1To.Text = CStr(dtbTilet_Rowwk("TO"))
+                        Me.lbl1To.Text = CStr(dtbTitle_Rowwk("TO"))
                     End If
                     Me.lbl1.Visible = True
                     Me.lbl1From.Visible = True
-                    Me.lbl1.Text = CStr(dtbTilet_Rowwk("NAME"))
-                    Me.lbl1From.Text = CStr(dtbTilet_Rowwk("FROM"))
+                    Me.lbl1.Text = CStr(dtbTitle_Rowwk("NAME"))
+                    Me.lbl1From.Text = CStr(dtbTitle_Rowwk("FROM"))
                 Case 1
                     '年月
-                    If CInt(dtbTilet_Rowwk("TOFLAG")) = 1 Then
+                    If CInt(dtbTitle_Rowwk("TOFLAG")) = 1 Then
                         Me.lbl2Kara.Visible = True
                         Me.lbl2To.Visible = True
-                        Me.lbl2To.Text = CStr(dtbTilet_Rowwk("TO"))
+                        Me.lbl2To.Text = CStr(dtbTitle_Rowwk("TO"))
                     End If
                     Me.lbl2.Visible = True
                     Me.lbl2From.Visible = True
-                    Me.lbl2.Text = CStr(dtbTilet_Rowwk("NAME"))
-                    Me.lbl2From.Text = CStr(dtbTilet_Rowwk("FROM"))
+                    Me.lbl2.Text = CStr(dtbTitle_Rowwk("NAME"))
+                    Me.lbl2From.Text = CStr(dtbTitle_Rowwk("FROM"))
                 Case 2
                     '日付
-                    If CInt(dtbTilet_Rowwk("TOFLAG")) = 1 Then
+                    If CInt(dtbTitle_Rowwk("TOFLAG")) = 1 Then
                         Me.lbl3Kara.Visible = True
                         Me.lbl3To.Visible = True
-                        Me.lbl3To.Text = CStr(dtbTilet_Rowwk("TO"))
+                        Me.lbl3To.Text = CStr(dtbTitle_Rowwk("TO"))
                     End If
                     Me.lbl3.Visible = True
 
                     Me.lbl3From.Visible = True
-                    Me.lbl3.Text = CStr(dtbTilet_Rowwk("NAME"))
-                    Me.lbl3From.Text = CStr(dtbTilet_Rowwk("FROM"))
+                    Me.lbl3.Text = CStr(dtbTitle_Rowwk("NAME"))
+                    Me.lbl3From.Text = CStr(dtbTitle_Rowwk("FROM"))
                 Case 3
                     '大分類
-                    If CInt(dtbTilet_Rowwk("TOFLAG")) = 1 Then
+                    If CInt(dtbTitle_Rowwk("TOFLAG")) = 1 Then
                         Me.lbl4Kara.Visible = True
                         Me.lbl4To.Visible = True
-                        Me.lbl4To.Text = CStr(dtbTilet_Rowwk("TO"))
+                        Me.lbl4To.Text = CStr(dtbTitle_Rowwk("TO"))
                     End If
                     Me.lbl4.Visible = True
                     Me.lbl4From.Visible = True
-                    Me.lbl4.Text = CStr(dtbTilet_Rowwk("NAME"))
-                    Me.lbl4From.Text = CStr(dtbTilet_Rowwk("FROM"))
+                    Me.lbl4.Text = CStr(dtbTitle_Rowwk("NAME"))
+                    Me.lbl4From.Text = CStr(dtbTitle_Rowwk("FROM"))
                 Case 4
                     '分類
-                    If CInt(dtbTilet_Rowwk("TOFLAG")) = 1 Then
+                    If CInt(dtbTitle_Rowwk("TOFLAG")) = 1 Then
                         Me.lbl5Kara.Visible = True
                         Me.lbl5To.Visible = True
-                        Me.lbl5To.Text = CStr(dtbTilet_Rowwk("TO"))
+                        Me.lbl5To.Text = CStr(dtbTitle_Rowwk("TO"))
                     End If
                     Me.lbl5.Visible = True
                     Me.lbl5From.Visible = True
-                    Me.lbl5.Text = CStr(dtbTilet_Rowwk("NAME"))
-                    Me.lbl5From.Text = CStr(dtbTilet_Rowwk("FROM"))
+                    Me.lbl5.Text = CStr(dtbTitle_Rowwk("NAME"))
+                    Me.lbl5From.Text = CStr(dtbTitle_Rowwk("FROM"))
                 Case 5
                     '部門
-                    If CInt(dtbTilet_Rowwk("TOFLAG")) = 1 Then
+                    If CInt(dtbTitle_Rowwk("TOFLAG")) = 1 Then
                         Me.lbl6Kara.Visible = True
                         Me.lbl6To.Visible = True
-                        Me.lbl6To.Text = CStr(dtbTilet_Rowwk("TO"))
+                        Me.lbl6To.Text = CStr(dtbTitle_Rowwk("TO"))
                     End If
                     Me.lbl6.Visible = True
                     Me.lbl6From.Visible = True
-                    Me.lbl6.Text = CStr(dtbTilet_Rowwk("NAME"))
-                    Me.lbl6From.Text = CStr(dtbTilet_Rowwk("FROM"))
+                    Me.lbl6.Text = CStr(dtbTitle_Rowwk("NAME"))
+                    Me.lbl6From.Text = CStr(dtbTitle_Rowwk("FROM"))
                 Case 6
                     '仕入先
-                    If CInt(dtbTilet_Rowwk("TOFLAG")) = 1 Then
+                    If CInt(dtbTitle_Rowwk("TOFLAG")) = 1 Then
                         Me.lbl7Kara.Visible = True
                         Me.lbl7To.Visible = True
-                        Me.lbl7To.Text = CStr(dtbTilet_Rowwk("TO"))
+                        Me.lbl7To.Text = CStr(dtbTitle_Rowwk("TO"))
                     End If
                     Me.lbl7.Visible = True
                     Me.lbl7From.Visible = True
-                    Me.lbl7.Text = CStr(dtbTilet_Rowwk("NAME"))
-                    Me.lbl7From.Text = CStr(dtbTilet_Rowwk("FROM"))
+                    Me.lbl7.Text = CStr(dtbTitle_Rowwk("NAME"))
+                    Me.lbl7From.Text = CStr(dtbTitle_Rowwk("FROM"))
                 Case 7
                     'メーカー
-                    If CInt(dtbTilet_Rowwk("TOFLAG")) = 1 Then
+                    If CInt(dtbTitle_Rowwk("TOFLAG")) = 1 Then
                         Me.lbl8Kara.Visible = True
                         Me.lbl8To.Visible = True
-                        Me.lbl8To.Text = CStr(dtbTilet_Rowwk("TO"))
+                        Me.lbl8To.Text = CStr(dtbTitle_Rowwk("TO"))
                     End If
                     Me.lbl8.Visible = True
                     Me.lbl8From.Visible = True
-                    Me.lbl8.Text = CStr(dtbTilet_Rowwk("NAME"))
-                    Me.lbl8From.Text = CStr(dtbTilet_Rowwk("FROM"))
+                    Me.lbl8.Text = CStr(dtbTitle_Rowwk("NAME"))
+                    Me.lbl8From.Text = CStr(dtbTitle_Rowwk("FROM"))
                 Case 8
                     ''Ｒｅｍ　品番
-                    If CInt(dtbTilet_Rowwk("TOFLAG")) = 1 Then
+                    If CInt(dtbTitle_Rowwk("TOFLAG")) = 1 Then
                         Me.lbl9Kara.Visible = True
                         Me.lbl9To.Visible = True
-                        Me.lbl9To.Text = CStr(dtbTilet_Rowwk("TO"))
+                        Me.lbl9To.Text = CStr(dtbTitle_Rowwk("TO"))
                     End If
                     Me.lbl9.Visible = True
                     Me.lbl9From.Visible = True
-                    Me.lbl9.Text = CStr(dtbTilet_Rowwk("NAME"))
-                    Me.lbl9From.Text = CStr(dtbTilet_Rowwk("FROM"))
+                    Me.lbl9.Text = CStr(dtbTitle_Rowwk("NAME"))
+                    Me.lbl9From.Text = CStr(dtbTitle_Rowwk("FROM"))
                 Case 9
                     'Rem 得意先
-                    If CInt(dtbTilet_Rowwk("TOFLAG")) = 1 Then
+                    If CInt(dtbTitle_Rowwk("TOFLAG")) = 1 Then
                         Me.lbl10Kara.Visible = True
                         Me.lbl10To.Visible = True
-                        Me.lbl10To.Text = CStr(dtbTilet_Rowwk("TO"))
+                        Me.lbl10To.Text = CStr(dtbTitle_Rowwk("TO"))
                     End If
                     Me.lbl10.Visible = True
                     Me.lbl10From.Visible = True
-                    Me.lbl10.Text = CStr(dtbTilet_Rowwk("NAME"))
-                    Me.lbl10From.Text = CStr(dtbTilet_Rowwk("FROM"))
+                    Me.lbl10.Text = CStr(dtbTitle_Rowwk("NAME"))
+                    Me.lbl10From.Text = CStr(dtbTitle_Rowwk("FROM"))
             End Select
         Next
 
