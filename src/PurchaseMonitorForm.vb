@@ -703,9 +703,7 @@ Public Class PurchaseMonitorForm
 
     End Sub
     Private Sub subチェックボックス定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim ii As Integer = intI
-
-        With gudtチェックボックス項目Data(ii)
+        With gudtチェックボックス項目Data(intI)
             .mintFlag = strData(1)
             .mstrGbxNm = strData(2)
             .mintLocationX = strData(3)
@@ -747,9 +745,7 @@ Public Class PurchaseMonitorForm
         End With
     End Sub
     Private Sub subラジオボックス定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim ii As Integer = intI
-
-        With gudtラジオボックス項目Data(ii)
+        With gudtラジオボックス項目Data(intI)
             .mintFlag = strData(1)
             .mstrGbxNm = strData(2)
             .mintLocationX = strData(3)
@@ -801,8 +797,7 @@ Public Class PurchaseMonitorForm
     End Sub
 
     Private Sub sub各項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim ii As Integer = intI
-        With gudt項目Data(ii)
+        With gudt項目Data(intI)
             .mstrName = strData(1)
             .mintFlag = strData(2)
             .mintKey = strData(3)
@@ -859,9 +854,7 @@ Public Class PurchaseMonitorForm
     End Sub
 
     Private Sub sub帳票ヘッダー項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim ii As Integer = intI
-
-        With gudt帳票ヘッダー項目Data(ii)
+        With gudt帳票ヘッダー項目Data(intI)
             .mstrHeaderNm1 = strData(1)
             .mstrHeaderNm2 = strData(2)
             .mstrHeaderNm3 = strData(3)
@@ -905,7 +898,6 @@ Public Class PurchaseMonitorForm
         Call subGetkisetuNM()
     End Sub
     Private Sub subGetBumonNM()
-        Dim strErr As String = ""
         Dim ddd(0) As DataColumn
 
         ddd(0) = gdtbBumon.Columns.Add("CD", GetType(System.Int32))
@@ -921,7 +913,6 @@ Public Class PurchaseMonitorForm
 
     End Sub
     Private Sub subGetSiireNM()
-        Dim strErr As String = ""
         Dim ddd(0) As DataColumn
 
         ddd(0) = gdtbSiire.Columns.Add("CD", GetType(System.Int32))
@@ -941,7 +932,6 @@ Public Class PurchaseMonitorForm
 
     End Sub
     Private Sub subGetMakerNM()
-        Dim strErr As String = ""
         Dim ddd(0) As DataColumn
 
         ddd(0) = gdtbMaker.Columns.Add("CD", GetType(System.Int32))
@@ -957,7 +947,6 @@ Public Class PurchaseMonitorForm
 
     End Sub
     Private Sub subGetColorNM()
-        Dim strErr As String = ""
         Dim ddd(0) As DataColumn
 
         ddd(0) = gdtbColor.Columns.Add("CD", GetType(System.Int32))
@@ -979,7 +968,6 @@ Public Class PurchaseMonitorForm
 
     End Sub
     Private Sub subGetsizeNM()
-        Dim strErr As String = ""
         Dim ddd(0) As DataColumn
 
         ddd(0) = gdtbSize.Columns.Add("CD", GetType(System.Int32))
@@ -999,7 +987,6 @@ Public Class PurchaseMonitorForm
     End Sub
 
     Private Sub subGetkisetuNM()
-        Dim strErr As String = ""
         Dim ddd(0) As DataColumn
 
         ddd(0) = gdtbkisetu.Columns.Add("CD", GetType(System.Int32))
@@ -1047,13 +1034,7 @@ Public Class PurchaseMonitorForm
 
 
     Public Sub gFrmプリント範囲_Disp_New_Go()
-        Dim datNow As DateTime
-        Dim intDate As Integer
-
         With gFrmプリント範囲
-            datNow = Now.AddYears(-1)
-            intDate = Format(datNow, "yyyyMMdd")
-
             ' The date number is shown with slashes after the fourth and sixth digits. For
             ' example, 12345678 shows as 1234/56/78.
             .txt日付From.Text = Format(gintSTART_Date, "0000/00/00")
@@ -1169,7 +1150,6 @@ Public Class PurchaseMonitorForm
     ''' </summary>
     Private Sub subＣＳＶ書出処理()
         'ＣＳＶファイル書き出し
-        Dim strFileName As String
         Dim intstatus As Integer
         With gobjCommDB
             If .FncGET_MSG(26, 26) Then
@@ -1189,7 +1169,6 @@ Public Class PurchaseMonitorForm
         gobjCommDB.mstrCSV_Write_Filter = "CSVファイル(*.csv)|*.CSV"
         gobjCommDB.mstrCSV_Write_Filter_Chk = ".CSV"
         gobjCommDB.pfcCSV_Write_Main()
-        strFileName = gobjCommDB.mstrCSV_Write_File_Name
         intstatus = gobjCommDB.mintCSV_Write_Status
         If intstatus = 0 Then
             With gobjCommDB
@@ -2417,7 +2396,6 @@ Public Class PurchaseMonitorForm
     ''' status. Only 0 lets the caller run the report.
     ''' </summary>
     Private Function subPDFFile_Out() As Integer
-        Dim strFILE_Name As String
         Dim intstatus As Integer
         With gobjCommDB
             .mstrCSV_Write_Title = Replace(Replace(gHeaderTitle, "　", ""), " ", "") & "ＰＤＦ書出し"
@@ -2428,7 +2406,6 @@ Public Class PurchaseMonitorForm
 
             .pfcCSV_Write_Main()
 
-            strFILE_Name = .mstrCSV_Write_File_Name
             intstatus = .mintCSV_Write_Status
 
             If intstatus = 0 Then
