@@ -214,7 +214,7 @@ Public Class PurchaseMonitorForm
         gintIni端末 = gobjCommDB.Xml初期設定.Xml端末
         gstrIni端末名称 = gobjCommDB.Xml初期設定.Xml端末名称
         glngIni担当者 = gobjCommDB.Xml初期設定.Xml担当者
-        gintInt複数起動 = gobjCommDB.Xml初期設定.Xml複数起動
+        gintIni複数起動 = gobjCommDB.Xml初期設定.Xml複数起動
         gstrIniオラクル = gobjCommDB.Xml初期設定.Xmlオラクル
         gstrIniCSV_READ_PATH = gobjCommDB.Xml初期設定.XmlCSV_READ_PATH
         gstrIniCSV_READ_PATHLast = gobjCommDB.Xml初期設定.XmlCSV_READ_PATHLast
@@ -473,7 +473,7 @@ Public Class PurchaseMonitorForm
 
             ' The master name tables are loaded once per run. Loading them again would add key
             ' columns whose names already exist.
-            Call SUBMaseter_NM_Table()
+            Call SUBMaster_NM_Table()
 
             .gudtチェックボックス項目Data(1).mblnchkNm1_Chk = True
             .gblnSNAME_Home_get = True
@@ -889,7 +889,7 @@ Public Class PurchaseMonitorForm
         End With
     End Sub
 
-    Private Sub SUBMaseter_NM_Table()
+    Private Sub SUBMaster_NM_Table()
         Call subGetBumonNM()
         Call subGetSiireNM()
         Call subGetMakerNM()
@@ -2451,7 +2451,7 @@ Public Class PurchaseMonitorForm
         Dim intFromDate As Integer
         Dim intToDate As Integer
         Dim intMakerFrom As Integer
-        Dim intメーカーTo As Integer
+        Dim intMakerTo As Integer
 
         Dim intMaker As Integer
 
@@ -2473,7 +2473,7 @@ Public Class PurchaseMonitorForm
         ' The maker range comes from the text boxes as typed. Both boxes must hold numbers for the
         ' conversion to succeed.
         intMakerFrom = gFrmプリント範囲.txtメーカーFrom.Text
-        intメーカーTo = gFrmプリント範囲.txtメーカーTo.Text
+        intMakerTo = gFrmプリント範囲.txtメーカーTo.Text
         intMaker = 0
 
         blnFKIN = gFrmプリント範囲.chk1_1.Checked
@@ -2588,7 +2588,7 @@ Public Class PurchaseMonitorForm
                 ' header whose lines set no maker keeps MAKER 0 and is dropped unless the range
                 ' starts at 0.
                 intMaker = drRec.Row("MAKER")
-                If intMaker >= intMakerFrom And intMaker <= intメーカーTo Then
+                If intMaker >= intMakerFrom And intMaker <= intMakerTo Then
                     dtSort1.ImportRow(drRec.Row)
                 End If
             Next
