@@ -2444,9 +2444,6 @@ Public Class PurchaseMonitorForm
         ' Sorting on the full key minus GYO puts each slip header directly before its lines. The
         ' CSV writer relies on this order to write a header row followed by its detail rows.
         Dim strOrderBy As String = " TENPO , SDATE , KUBN , SEQ , SUB , MGYO "
-        Dim blnFKIN As Boolean
-        Dim blnFKON As Boolean
-        Dim blnFKAI As Boolean
 
         Dim intFromDate As Integer
         Dim intToDate As Integer
@@ -2455,7 +2452,7 @@ Public Class PurchaseMonitorForm
 
         Dim intMaker As Integer
 
-        Dim blnErrFlag As Boolean = False
+        Dim blnNoErr As Boolean = False
 
         Dim dtSort1 As DataTable
         Dim dvSort As DataView
@@ -2463,9 +2460,8 @@ Public Class PurchaseMonitorForm
 
         Dim intRTN As Integer
 
-        ' Although the flag is named for errors, True means everything succeeded so far, and each
-        ' step sets it False to stop the later steps.
-        blnErrFlag = True
+        ' True means everything succeeded so far, and each step sets it False to stop the later steps.
+        blnNoErr = True
         ' Removing the slashes turns the displayed date into an eight-digit number, which fits in
         ' Integer. The text must be numeric, or the conversion throws.
         intFromDate = Replace(gFrmプリント範囲.txt日付From.Text, "/", "")
@@ -2475,10 +2471,6 @@ Public Class PurchaseMonitorForm
         intMakerFrom = gFrmプリント範囲.txtメーカーFrom.Text
         intMakerTo = gFrmプリント範囲.txtメーカーTo.Text
         intMaker = 0
-
-        blnFKIN = gFrmプリント範囲.chk1_1.Checked
-        blnFKON = gFrmプリント範囲.chk1_2.Checked
-        blnFKAI = gFrmプリント範囲.chk1_3.Checked
 
         With gobjCommDB
             If .FncGET_MSG(37, 37) Then
@@ -2504,12 +2496,12 @@ Public Class PurchaseMonitorForm
             .mintFromMain = 701
             .mintToMain = 799
             intRTN = .fncGetPaternSize(gdtbSIZEPAT)
-            If intRTN < 0 Then blnErrFlag = False
+            If intRTN < 0 Then blnNoErr = False
 
         End With
         gFrmプリント範囲.CntFP.mcntFPintPbar(1) = 1
         gFrmプリント範囲.CntFP.cntsubFP_Disp(6)
-        If blnErrFlag Then      '   エラーなし
+        If blnNoErr Then      '   エラーなし
             With gFrmモニター明細
                 ' Parameters are reset first, so only the filters set below and in
                 ' subモニター明細_共通項目作成 are active for this fetch.
@@ -2570,13 +2562,13 @@ Public Class PurchaseMonitorForm
                     Call subdtbData_To_dtbMain_Syori()
 
                 Else
-                    blnErrFlag = False
+                    blnNoErr = False
                 End If
 
             End With
         End If
 
-        If blnErrFlag Then      '   エラーなし
+        If blnNoErr Then      '   エラーなし
             gFrmプリント範囲.CntFP.mcntFPintPbar(1) = 3
             gFrmプリント範囲.CntFP.cntsubFP_Disp(6)
             dvSort = gdtbMain.DefaultView
@@ -2602,13 +2594,13 @@ Public Class PurchaseMonitorForm
             gFrmプリント範囲.CntFP.cntsubFP_Disp(6)
         End If
 
-        If blnErrFlag Then      '   エラーなし
+        If blnNoErr Then      '   エラーなし
             mdecRec_Cnt = gdtbMain.Rows.Count
             ' An empty result shows message 15 and returns False, so no report, PDF or CSV is
             ' started for zero rows.
             If mdecRec_Cnt = 0 Then
                 Call SubNo_Data()
-                blnErrFlag = False
+                blnNoErr = False
             Else
 
                 gFrmプリント範囲.CntFP.mcntFPintPbar(1) = 5
@@ -2622,7 +2614,7 @@ Public Class PurchaseMonitorForm
         gFrmプリント範囲.CntFP.mcntFPstrMsg = ""
         gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
         gFrmプリント範囲.CntFP.Refresh()    '   待機
-        Return blnErrFlag
+        Return blnNoErr
 
     End Function
     ''' <summary>
