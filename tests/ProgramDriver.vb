@@ -189,12 +189,18 @@ Public Class ProgramDriver
         Catch ex As IOException
         End Try
         ' The program is closed form by form, the last opened first, so the next test starts alone.
-        For intTry As Integer = 1 To 10
-            If mthread Is Nothing OrElse Not mthread.IsAlive Then Exit Sub
-            Dim frm As Form = Ui(Function() Application.OpenForms.Cast(Of Form)().Last(Function(f) IsLive(f) AndAlso f.Visible))
-            frm.BeginInvoke(New Action(AddressOf frm.Close))
-            WaitFor(Function() Not mthread.IsAlive OrElse Not IsLive(frm) OrElse Not frm.Visible, "a form to close", 10)
-        Next
+        ' Between two forms none may be open for a moment; then the next one is looked for again.
+        Dim datEnd As DateTime = Now.AddSeconds(30)
+        Do While mthread IsNot Nothing AndAlso mthread.IsAlive AndAlso Now < datEnd
+            Dim frm As Form = Nothing
+            Try
+                frm = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) IsLive(f) AndAlso f.Visible)
+                If frm IsNot Nothing Then frm.BeginInvoke(New Action(AddressOf frm.Close))
+            Catch ex As InvalidOperationException
+            End Try
+            Thread.Sleep(200)
+        Loop
+        If mthread Is Nothing OrElse Not mthread.IsAlive Then Exit Sub
         Throw New TimeoutException("the program did not end")
     End Sub
 End Class
