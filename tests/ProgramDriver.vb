@@ -190,18 +190,15 @@ Public Class ProgramDriver
         End Try
         ' The program is closed form by form, the last opened first, so the next test starts alone.
         ' Between two forms none may be open for a moment; then the next one is looked for again.
-        Dim datEnd As DateTime = Now.AddSeconds(30)
-        Do While mthread IsNot Nothing AndAlso mthread.IsAlive AndAlso Now < datEnd
-            Dim frm As Form = Nothing
-            Try
-                frm = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) IsLive(f) AndAlso f.Visible)
-                If frm IsNot Nothing Then frm.BeginInvoke(New Action(AddressOf frm.Close))
-            Catch ex As InvalidOperationException
-            End Try
-            Thread.Sleep(200)
-        Loop
-        If mthread Is Nothing OrElse Not mthread.IsAlive Then Exit Sub
-        Throw New TimeoutException("the program did not end")
+        WaitFor(Function()
+                    If mthread Is Nothing OrElse Not mthread.IsAlive Then Return True
+                    Try
+                        Dim frm As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) IsLive(f) AndAlso f.Visible)
+                        If frm IsNot Nothing Then frm.BeginInvoke(New Action(AddressOf frm.Close))
+                    Catch ex As InvalidOperationException
+                    End Try
+                    Return False
+                End Function, "the program to end")
     End Sub
 End Class
 
